@@ -38,7 +38,7 @@ Partial Public Class App
         ' Any failure while reporting is swallowed.
         Try
             Dim errorMsg As String = e.ExceptionObject.Message + e.ExceptionObject.StackTrace
-            errorMsg = errorMsg.Replace(""""c, "'"c).Replace(vbCrLf, "\n")
+            errorMsg = errorMsg.Replace(""""c, "'"c).Replace(Environment.NewLine, "\n")
 
             ' The message is embedded in a JavaScript string literal, so double quotes become
             ' apostrophes and line breaks become \n escapes; otherwise the literal would end early
