@@ -108,7 +108,7 @@ Partial Public Class MainPage
     Private Sub MediaElement1_MediaEnded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) Handles MediaElement1.MediaEnded
         ' Rewinding to zero and playing again loops the video. The buttons are left as they would
         ' be during playback.
-        MediaElement1.Position = TimeSpan.FromSeconds(0)
+        MediaElement1.Position = TimeSpan.Zero
         MediaElement1.Play()
         playButton.IsEnabled = False
         pauseButton.IsEnabled = True
