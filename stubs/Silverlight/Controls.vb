@@ -23,7 +23,7 @@ Namespace System.Windows.Controls
         Inherits UIElement
         Public Property Text As String
 
-        Friend Overrides Function Shows() As String
+        Friend Overrides Function ShowContent() As String
             Return Text
         End Function
     End Class
@@ -38,7 +38,7 @@ Namespace System.Windows.Controls
             If IsEnabled Then RaiseEvent Click(Me, New RoutedEventArgs())
         End Sub
 
-        Friend Overrides Function Shows() As String
+        Friend Overrides Function ShowContent() As String
             Return Content & If(IsEnabled, " (enabled)", " (disabled)")
         End Function
     End Class
@@ -47,8 +47,8 @@ Namespace System.Windows.Controls
         Inherits UIElement
         Public ReadOnly Property Blocks As New List(Of Documents.Paragraph)
 
-        Friend Overrides Function Shows() As String
-            Return String.Join(vbLf, Blocks.Select(Function(b) b.Shows()))
+        Friend Overrides Function ShowContent() As String
+            Return String.Join(vbLf, Blocks.Select(Function(b) b.ShowContent()))
         End Function
     End Class
 
@@ -73,7 +73,7 @@ Namespace System.Windows.Controls
             RaiseEvent MediaEnded(Me, New RoutedEventArgs())
         End Sub
 
-        Friend Overrides Function Shows() As String
+        Friend Overrides Function ShowContent() As String
             Return $"{Source} {state} {Position}"
         End Function
     End Class
@@ -83,7 +83,7 @@ Namespace System.Windows.Controls
         Public Property AutoGenerateColumns As Boolean = True
         Public Property ItemsSource As IEnumerable = New Object() {}
 
-        Friend Overrides Function Shows() As String
+        Friend Overrides Function ShowContent() As String
             Dim items = ItemsSource.Cast(Of Object)()
             Dim columns = If(AutoGenerateColumns, items.FirstOrDefault()?.GetType().GetProperties(), Nothing)
             If columns Is Nothing Then Return ""
@@ -98,7 +98,7 @@ Namespace System.Windows.Documents
     Public Class Paragraph
         Public ReadOnly Property Inlines As New List(Of Inline)
 
-        Friend Function Shows() As String
+        Friend Function ShowContent() As String
             Return String.Concat(Inlines.Select(Function(i) If(TryCast(i, Run)?.Text, vbLf)))
         End Function
     End Class

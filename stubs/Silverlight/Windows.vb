@@ -99,10 +99,10 @@ Namespace System.Windows
         End Sub
 
         Friend Overridable Function Show() As String
-            Return Name & ": " & Shows()
+            Return Name & ": " & ShowContent()
         End Function
 
-        Friend Overridable Function Shows() As String
+        Friend Overridable Function ShowContent() As String
             Return ""
         End Function
     End Class
