@@ -55,9 +55,9 @@ Namespace System.Windows
                 p.SetValue(target, If(type Is GetType(Object), a.Value, ComponentModel.TypeDescriptor.GetConverter(type).ConvertFromInvariantString(a.Value)))
                 If p.Name = "Name" Then scope.Names(a.Value) = target
             Next
+            Dim content = {"Children", "Inlines", "Content"}.FirstOrDefault(Function(n) target.GetType().GetProperty(n) IsNot Nothing)
             For Each c In x.Elements()
                 Dim name = c.Name.LocalName.Split("."c)
-                Dim content = {"Children", "Inlines", "Content"}.FirstOrDefault(Function(n) target.GetType().GetProperty(n) IsNot Nothing)
                 Dim p = target.GetType().GetProperty(If(name.Length = 2, name(1), content))
                 For Each child In If(name.Length = 2, c.Elements(), {c})
                     Dim cls = GetType(Application).Assembly.GetTypes().First(Function(t) t.Name = child.Name.LocalName)
